@@ -23,7 +23,7 @@ Public Class Form1Tests
 
     ' Starts a user who waits for the window titled title, then types and presses keys in it.
     Private Shared Function Answer(title As String, input As String) As Process
-        Return Process.Start("sh", "-c ""xdotool search --sync --onlyvisible --name '^" & title & "$' windowfocus --sync && sleep 0.5 && xdotool " & input & """")
+        Return Process.Start("sh", "-c ""until xdotool search --onlyvisible --name '^" & title & "$' windowfocus --sync; do sleep 0.1; done; sleep 0.5; xdotool " & input & """")
     End Function
 
     ' Chooses file in the Load Map... dialog, or cancels it when file is Nothing, and answers the

@@ -12,6 +12,7 @@ Public Class Form1Tests
     Public Sub New()
         form.StartPosition = FormStartPosition.Manual
         form.Location = New Point(100, 100)
+        form.OpenFileDialog1.InitialDirectory = dir
         form.Show()
         Application.DoEvents()
     End Sub

@@ -19,12 +19,14 @@ Public Class Form1
         End If
 
         Try
+            Dim oldimage As Image = PictureBox1.Image
             imagefile = Bitmap.FromFile(OpenFileDialog1.FileName)
 
 
-            ' The picture box gets its own image loaded from the same file. imagefile keeps the
-            ' pixel size that resizing and button placement read.
-            PictureBox1.Image = Image.FromFile(OpenFileDialog1.FileName)
+            ' The picture box shows the same bitmap, whose pixel size resizing and button placement
+            ' read. The previous map is released.
+            PictureBox1.Image = imagefile
+            If oldimage IsNot Nothing Then oldimage.Dispose()
             ' Sets the outer window size, border included, to the image size.
             Width = imagefile.Width
             Height = imagefile.Height

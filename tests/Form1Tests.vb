@@ -58,10 +58,17 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub LoadMapShowsTheImageAtItsSize()
-        Assert.False(LoadMap(Map("map.png", 400, 300)))
+        Dim file As String = Map("map.png", 400, 300)
+        Assert.False(LoadMap(file))
 
-        Assert.NotNull(form.PictureBox1.Image)
+        Dim first As Image = form.PictureBox1.Image
+        Assert.NotNull(first)
         Assert.Equal(New Size(400, 300), form.Size)
+
+        ' Loading again releases the map shown before.
+        Assert.False(LoadMap(file))
+        Assert.NotSame(first, form.PictureBox1.Image)
+        Assert.Throws(Of ArgumentException)(Function() first.Width)
     End Sub
 
     <Fact>

@@ -30,6 +30,7 @@ Public Class Form1
             ' Sets the outer window size, border included, to the image size.
             Width = imagefile.Width
             Height = imagefile.Height
+            zoom = False
 
 
         Catch ex As Exception

@@ -151,6 +151,14 @@ Public Class Form1Tests
         Assert.Equal(New Size(200, 150), form.Size)
         Raise(form.PictureBox1, "OnMouseWheel", Wheel(120))
         Assert.Equal(New Size(400, 300), form.Size)
+
+        ' A map loaded while zoomed out opens at full size, and the next notch down halves it.
+        Raise(form.PictureBox1, "OnMouseWheel", Wheel(-120))
+        LoadMap(Map("map.png", 400, 300))
+        Assert.Equal(New Size(400, 300), form.Size)
+        Raise(form, "OnKeyDown", New KeyEventArgs(Keys.ShiftKey Or Keys.Shift))
+        Raise(form.PictureBox1, "OnMouseWheel", Wheel(-120))
+        Assert.Equal(New Size(200, 150), form.Size)
     End Sub
 
     ' The corners of the image as Zoom draws it in the picture box.

@@ -11,8 +11,8 @@ Public Class Form1
 
     Private Sub LoadMapToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoadMapToolStripMenuItem.Click
         fileopening = True
-        Dim genfx As DialogResult = OpenFileDialog1.ShowDialog(Me)
-        If genfx = Windows.Forms.DialogResult.Cancel Then
+        Dim result As DialogResult = OpenFileDialog1.ShowDialog(Me)
+        If result = Windows.Forms.DialogResult.Cancel Then
             fileopening = False
             Exit Sub
 

@@ -34,7 +34,7 @@ Public Class Form1
 
 
         Catch ex As Exception
-            MsgBox("Failed to open Image: " + vbCrLf + ex.Message.ToString)
+            MsgBox("Failed to open Image: " + vbCrLf + ex.Message)
         End Try
 
         ' This runs after both success and failure, so the drag block always ends. Timer1 is never

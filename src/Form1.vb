@@ -105,7 +105,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub PictureBox1_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub Form1_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         ' Shift returns early, so Shift+Ctrl never hides the window.
         If e.Shift Then
             shiftDown = True
@@ -124,7 +124,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub PictureBox1_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
+    Private Sub Form1_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
 
         If e.Shift = False Then
             shiftDown = False
